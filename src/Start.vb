@@ -8,7 +8,9 @@ Public Class Start
 
   Private bmpDirection As System.Drawing.Bitmap
   Private gDirection As System.Drawing.Graphics
-  Private StatusMessage As String
+  Private StatusMessage As String = "Port open"
+  ' Received text not yet ending in a line break, kept for the next tick.
+  Private RxBuffer As String = String.Empty
 
   Private ScaleCompass As Single
   Private RadiusCompass As Integer
@@ -174,12 +176,12 @@ Public Class Start
         ' Both the needle and the direction arrow are passed angle minus 90, so the two drawings
         ' use the same angle reference.
         DrawArrow(gDirection, CenterCompass, RadiusCompass, RadiusCompass, RadiusCompass / 6, MyPosition.Bearing - 90, True, brsRed, brsOrange, brsGray, brsDarkGray)
-        .FillEllipse(brsDarkGray, CenterCompass.X - RadiusCompass / 6, CenterCompass.Y - RadiusCompass / 6, _
-                     RadiusCompass / 6 * 2, RadiusCompass / 6 * 2)
-        .FillEllipse(brsGray, CenterCompass.X - RadiusCompass / 8, CenterCompass.Y - RadiusCompass / 8, _
-                     RadiusCompass / 8 * 2, RadiusCompass / 8 * 2)
-        .FillEllipse(brsWhite, CenterCompass.X - RadiusCompass / 12, CenterCompass.Y - RadiusCompass / 12, _
-                     RadiusCompass / 12 * 2, RadiusCompass / 12 * 2)
+        .FillEllipse(brsDarkGray, CInt(CenterCompass.X - RadiusCompass / 6), CInt(CenterCompass.Y - RadiusCompass / 6), _
+                     CInt(RadiusCompass / 6 * 2), CInt(RadiusCompass / 6 * 2))
+        .FillEllipse(brsGray, CInt(CenterCompass.X - RadiusCompass / 8), CInt(CenterCompass.Y - RadiusCompass / 8), _
+                     CInt(RadiusCompass / 8 * 2), CInt(RadiusCompass / 8 * 2))
+        .FillEllipse(brsWhite, CInt(CenterCompass.X - RadiusCompass / 12), CInt(CenterCompass.Y - RadiusCompass / 12), _
+                     CInt(RadiusCompass / 12 * 2), CInt(RadiusCompass / 12 * 2))
 
         If Not BigCompass Then
           Dim strMeasure As String
@@ -412,6 +414,52 @@ Public Class Start
     Else
       stbStatus.Text = "No Port open"
     End If
+  End Sub
+
+  ''' <summary>
+  ''' Reads what the port has received, parses each whole $GPRMC sentence, lays out the compass for
+  ''' the current view and redraws the form.
+  ''' </summary>
+  Private Sub tmr_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmr.Tick
+    Try
+      RxBuffer &= objPort.ReadExisting()
+      Dim EndLine As Integer = RxBuffer.IndexOf(ControlChars.Lf)
+      Do While EndLine >= 0
+        Dim Sentence As String = RxBuffer.Substring(0, EndLine).Trim()
+        RxBuffer = RxBuffer.Substring(EndLine + 1)
+        If Sentence.StartsWith("$GPRMC") Then
+          If MyPosition.ParseGPRMC(Sentence) Then DataAcquired = True
+          GPSConnected = MyPosition.SatelliteFix
+          StatusMessage = IIf(GPSConnected, "Port open - GPS fix", "Port open - No GPS fix")
+        End If
+        EndLine = RxBuffer.IndexOf(ControlChars.Lf)
+      Loop
+    Catch ex As Exception
+      GPSConnected = False
+      StatusMessage = "Port read error - " & ex.Message
+    End Try
+    stbStatus.Text = StatusMessage
+
+    ' The small compass sits in the lower-left corner above the status bar, half the width of the
+    ' form; the big one is as large as the form allows, centred.
+    Dim Margin As Integer = CInt(5 / DimScale)
+    Dim AreaHeight As Integer = bmpDirection.Height - stbStatus.Height
+    CompassSrcRect = New System.Drawing.Rectangle(0, 0, My.Resources.Compass.Width, My.Resources.Compass.Height)
+    If BigCompass Then
+      ScaleCompass = (MinValue(bmpDirection.Width, AreaHeight) - 2 * Margin) / CompassSrcRect.Width
+    Else
+      ScaleCompass = (MinValue(bmpDirection.Width / 2, AreaHeight / 2) - Margin) / CompassSrcRect.Width
+    End If
+    Dim Side As Integer = CInt(CompassSrcRect.Width * ScaleCompass)
+    If BigCompass Then
+      CompassDestRect = New System.Drawing.Rectangle((bmpDirection.Width - Side) \ 2, (AreaHeight - Side) \ 2, Side, Side)
+    Else
+      CompassDestRect = New System.Drawing.Rectangle(Margin, AreaHeight - Side - Margin, Side, Side)
+    End If
+    CenterCompass = New Point(CompassDestRect.X + Side \ 2, CompassDestRect.Y + Side \ 2)
+    RadiusCompass = CInt(Side * 0.4)
+
+    Me.Invalidate()
   End Sub
 #End Region
 
