@@ -18,7 +18,7 @@ Module Config
     Public CollRecents As List(Of MyCoords) = New List(Of MyCoords)
 
     '---THE SYSTEM DIR OF THIS PROGRAM---
-    Public DirProgram As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+    Public DirProgram As String = Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath)
 
     '---CULTURE INFO NMEA---
     Public NmeaCultureInfo As New CultureInfo("en-US")
