@@ -43,9 +43,9 @@ Module Utils
 
     Public Function DirectionDegree(ByVal lat1 As Double, ByVal [lon1] As Double, ByVal lat2 As Double, ByVal [lon2] As Double) As Single
         Dim dReturn As Single
-        ' Math.Sin and Math.Cos take radians and nothing here converts the inputs, so lat and lon
-        ' must already be in radians. Only the result is turned into degrees.
-        dReturn = CSng(Utils.Rad2Deg(Math.Atan2(Math.Sin(lon2 - lon1) * Math.Cos(lat2), Math.Cos(lat1) * Math.Sin(lat2) - Math.Sin(lat1) * Math.Cos(lat2) * Math.Cos(lon2 - lon1))))
+        ' lat and lon are in degrees, as Distance takes them; Math.Sin and Math.Cos take radians, so
+        ' the inputs are turned into radians and the result back into degrees.
+        dReturn = CSng(Utils.Rad2Deg(Math.Atan2(Math.Sin(Deg2Rad(lon2 - lon1)) * Math.Cos(Deg2Rad(lat2)), Math.Cos(Deg2Rad(lat1)) * Math.Sin(Deg2Rad(lat2)) - Math.Sin(Deg2Rad(lat1)) * Math.Cos(Deg2Rad(lat2)) * Math.Cos(Deg2Rad(lon2 - lon1)))))
         ' Atan2 gives -180 to 180. Negatives are moved into 0 to 360, so -90 becomes 270.
         If dReturn < 0 Then dReturn = 360.0F - Math.Abs(dReturn)
         Return dReturn
