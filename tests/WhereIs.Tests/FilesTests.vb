@@ -90,4 +90,40 @@ Public Class FilesTests
         Assert.Same(WhereIs.Config.CollRecents(1), WhereIs.Config.Destination)
     End Sub
 
+    <Fact>
+    Public Sub RecentsFormRenamesAndDeletesAndSaves()
+        WhereIs.Config.CollRecents.Add(New WhereIs.MyCoords("Car"))
+        WhereIs.Config.CollRecents.Add(New WhereIs.MyCoords("Home"))
+        Using Form As New WhereIs.Recents
+            Form.Show()
+            Form.lsbRecents.SelectedIndex = 1
+            Assert.Same(Form.ctmRecents, Form.lsbRecents.ContextMenu)
+            DialogAnswer.Click(Form.mniRename, "OK", "Work")
+            Assert.StartsWith("Work (", Form.lsbRecents.Items(1))
+            Form.lsbRecents.SelectedIndex = 0
+            DialogAnswer.Click(Form.mniDelete, "Yes")
+            Assert.Equal(1, Form.lsbRecents.Items.Count)
+        End Using
+        WhereIs.Utils.LoadRecents()
+        Assert.Equal("Work", WhereIs.Config.CollRecents.Single().NamePos)
+    End Sub
+
+    <Fact>
+    Public Sub SettingsAsksForARestartWhenTheRefreshChangesAndCancelKeepsAll()
+        WhereIs.Config.TimeRefresh = 500
+        Using Form As New WhereIs.Settings
+            Form.Show()
+            Form.nudTimeRefresh.Value = 1000
+            Form.mniCancel.PerformClick()
+        End Using
+        Assert.Equal(500, WhereIs.Config.TimeRefresh)
+        Assert.False(File.Exists(SettingsFile))
+        Using Form As New WhereIs.Settings
+            Form.Show()
+            Form.nudTimeRefresh.Value = 1000
+            Assert.Equal("Message", DialogAnswer.Click(Form.mniSave, "OK"))
+        End Using
+        Assert.Equal(1000, WhereIs.Config.TimeRefresh)
+    End Sub
+
 End Class

@@ -6,6 +6,8 @@ Public Class StartTests
 
     Private ReadOnly PortFile As String = Path.GetTempFileName()
     Private ReadOnly Form As New WhereIs.Start
+    Private ReadOnly RecentsFile As String = Path.Combine(WhereIs.Config.DirProgram, "Recents.dat")
+    Private Const Fix As String = "$GPRMC,123519,A,4807.0380,S,01131.0000,W,022.4,084.4,230394,003.1,W*6A" & vbCrLf
 
     Public Sub New()
         WhereIs.Config.MyPosition = New WhereIs.MyCoords("My position")
@@ -19,6 +21,8 @@ Public Class StartTests
         Form.Close()
         Form.Dispose()
         File.Delete(PortFile)
+        File.Delete(RecentsFile)
+        WhereIs.Config.Destination = Nothing
     End Sub
 
     ' Shows the form and lets its timer tick until the condition holds or two seconds pass.
@@ -41,8 +45,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub TickReadsThePositionFromThePort()
-        File.WriteAllText(PortFile, "$GPGSA,A,3,04,05,,,,,,,,,,,2.5,1.3,2.1*39" & vbCrLf &
-                          "$GPRMC,123519,A,4807.0380,S,01131.0000,W,022.4,084.4,230394,003.1,W*6A" & vbCrLf)
+        File.WriteAllText(PortFile, "$GPGSA,A,3,04,05,,,,,,,,,,,2.5,1.3,2.1*39" & vbCrLf & Fix)
         RunUntil(Function() WhereIs.Config.DataAcquired)
         Assert.True(WhereIs.Config.GPSConnected)
         Assert.Equal(-(48 + 7.038 / 60), WhereIs.Config.MyPosition.Latitude, 6)
@@ -62,6 +65,66 @@ Public Class StartTests
         Assert.Equal(84.4, WhereIs.Config.MyPosition.Bearing, 6)
         Assert.False(WhereIs.Config.GPSConnected)
         Assert.Equal("Port open - No GPS fix", Form.stbStatus.Text)
+    End Sub
+
+    <Fact>
+    Public Sub GetActualPositionSavesANamedDestination()
+        File.WriteAllText(PortFile, Fix)
+        RunUntil(Function() WhereIs.Config.GPSConnected)
+        DialogAnswer.Click(Form.mniGetPosition, "OK", "Car")
+        Assert.Equal("Car", WhereIs.Config.Destination.NamePos)
+        Assert.Equal(WhereIs.Config.MyPosition.Latitude, WhereIs.Config.Destination.Latitude)
+        Assert.Same(WhereIs.Config.Destination, WhereIs.Config.CollRecents(0))
+        Assert.StartsWith("Car|", File.ReadAllText(RecentsFile))
+    End Sub
+
+    <Fact>
+    Public Sub GetActualPositionSavesNothingWithoutGpsOrName()
+        Form.Show()
+        Assert.Equal("Message", DialogAnswer.Click(Form.mniGetPosition, "OK"))
+        File.WriteAllText(PortFile, Fix)
+        RunUntil(Function() WhereIs.Config.GPSConnected)
+        DialogAnswer.Click(Form.mniGetPosition, "Cancel")
+        Assert.Null(WhereIs.Config.Destination)
+        Assert.False(File.Exists(RecentsFile))
+    End Sub
+
+    <Fact>
+    Public Sub ClearAsksThenDropsTheDestination()
+        Form.Show()
+        WhereIs.Config.Destination = New WhereIs.MyCoords("Car")
+        DialogAnswer.Click(Form.mniClear, "No")
+        Assert.NotNull(WhereIs.Config.Destination)
+        Assert.Equal("Request confirm", DialogAnswer.Click(Form.mniClear, "Yes"))
+        Assert.Null(WhereIs.Config.Destination)
+    End Sub
+
+    <Fact>
+    Public Sub CompassMenuTogglesTheBigCompassOnceDataIsIn()
+        Form.Show()
+        Form.mniCompass.PerformClick()
+        Assert.Equal("Compass", Form.mniCompass.Text)
+        File.WriteAllText(PortFile, Fix)
+        RunUntil(Function() WhereIs.Config.DataAcquired)
+        Form.mniCompass.PerformClick()
+        Assert.Equal("Compass Off", Form.mniCompass.Text)
+        Form.mniCompass.PerformClick()
+        Assert.Equal("Compass On", Form.mniCompass.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ExitClosesThePortAndTheForm()
+        Form.Show()
+        Form.mniExit.PerformClick()
+        Assert.Equal("Port close", Form.stbStatus.Text)
+        Assert.True(Form.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub NotYetThereSaysUnderConstruction()
+        Form.Show()
+        Assert.Equal("Message", DialogAnswer.Click(Form.mniSatView, "OK"))
+        Assert.Equal("Message", DialogAnswer.Click(Form.mniSetManualPosition, "OK"))
     End Sub
 
 End Class
