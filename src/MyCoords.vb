@@ -101,8 +101,8 @@ Public Class MyCoords
                 'LATITUDINE
                 If m_Latitude >= 0 Then GradeStr = "N" Else GradeStr = "S"
                 If Formatted Then
-                    GratesPos = Int(m_Latitude)
-                    MiniutsPos = Math.Round((m_Latitude - Int(m_Latitude)) * 60, 6)
+                    GratesPos = Int(Math.Abs(m_Latitude))
+                    MiniutsPos = Math.Round((Math.Abs(m_Latitude) - GratesPos) * 60, 6)
                     SecondsPos = Math.Round((MiniutsPos - Int(MiniutsPos)) * 60, 3)
                     Result = GratesPos & "° " & Int(MiniutsPos) & "' " & SecondsPos & "" & Chr(34) & " " & GradeStr
                 Else
@@ -115,8 +115,8 @@ Public Class MyCoords
                 'LONGITUDINE
                 If m_Longitude >= 0 Then GradeStr = "E" Else GradeStr = "W"
                 If Formatted Then
-                    GratesPos = Int(m_Longitude)
-                    MiniutsPos = Math.Round((m_Longitude - Int(m_Longitude)) * 60, 6)
+                    GratesPos = Int(Math.Abs(m_Longitude))
+                    MiniutsPos = Math.Round((Math.Abs(m_Longitude) - GratesPos) * 60, 6)
                     SecondsPos = Math.Round((MiniutsPos - Int(MiniutsPos)) * 60, 3)
                     Result = GratesPos & "° " & Int(MiniutsPos) & "' " & SecondsPos & "" & Chr(34) & " " & GradeStr
                 Else

@@ -9,6 +9,8 @@ Public Class MyCoordsTests
         Assert.True(Position.ParseGPRMC(Sentence))
         Assert.Equal(-48.1173, Position.Latitude, 4)
         Assert.Equal(-11.516667, Position.Longitude, 6)
+        Assert.Equal("48° 7' 2.28"" S", Position.CoordsToStr("Latitude", True))
+        Assert.Equal("11° 31' 0"" W", Position.CoordsToStr("Longitude", True))
     End Sub
 
     <Fact>
