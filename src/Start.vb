@@ -444,7 +444,7 @@ Public Class Start
     ' form; the big one is as large as the form allows, centred.
     Dim Margin As Integer = CInt(5 / DimScale)
     Dim AreaHeight As Integer = bmpDirection.Height - stbStatus.Height
-    CompassSrcRect = New System.Drawing.Rectangle(0, 0, My.Resources.Compass.Width, My.Resources.Compass.Height)
+    CompassSrcRect = New System.Drawing.Rectangle(Point.Empty, My.Resources.Compass.Size)
     If BigCompass Then
       ScaleCompass = (MinValue(bmpDirection.Width, AreaHeight) - 2 * Margin) / CompassSrcRect.Width
     Else
