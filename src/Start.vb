@@ -444,18 +444,17 @@ Public Class Start
     ' form; the big one is as large as the form allows, centred.
     Dim Margin As Integer = CInt(5 / DimScale)
     Dim AreaHeight As Integer = bmpDirection.Height - stbStatus.Height
-    CompassSrcRect = New System.Drawing.Rectangle(Point.Empty, My.Resources.Compass.Size)
+    ' The resource makes a new bitmap at each read, so its size is read once.
+    If CompassSrcRect.IsEmpty Then CompassSrcRect = New System.Drawing.Rectangle(Point.Empty, My.Resources.Compass.Size)
+    Dim Side As Integer
     If BigCompass Then
-      ScaleCompass = (MinValue(bmpDirection.Width, AreaHeight) - 2 * Margin) / CompassSrcRect.Width
-    Else
-      ScaleCompass = (MinValue(bmpDirection.Width / 2, AreaHeight / 2) - Margin) / CompassSrcRect.Width
-    End If
-    Dim Side As Integer = CInt(CompassSrcRect.Width * ScaleCompass)
-    If BigCompass Then
+      Side = MinValue(bmpDirection.Width, AreaHeight) - 2 * Margin
       CompassDestRect = New System.Drawing.Rectangle((bmpDirection.Width - Side) \ 2, (AreaHeight - Side) \ 2, Side, Side)
     Else
+      Side = MinValue(bmpDirection.Width / 2, AreaHeight / 2) - Margin
       CompassDestRect = New System.Drawing.Rectangle(Margin, AreaHeight - Side - Margin, Side, Side)
     End If
+    ScaleCompass = Side / CompassSrcRect.Width
     CenterCompass = New Point(CompassDestRect.X + Side \ 2, CompassDestRect.Y + Side \ 2)
     RadiusCompass = CInt(Side * 0.4)
 
