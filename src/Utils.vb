@@ -106,7 +106,8 @@ Module Utils
     Public Function Distance(ByVal lat1 As Double, ByVal [lon1] As Double, ByVal lat2 As Double, ByVal [lon2] As Double, ByVal unit As String) As Double
         Dim Theta As Double = lon1 - lon2
         Dim Dist As Double = Math.Sin(Deg2Rad(lat1)) * Math.Sin(Deg2Rad(lat2)) + Math.Cos(Deg2Rad(lat1)) * Math.Cos(Deg2Rad(lat2)) * Math.Cos(Deg2Rad(Theta))
-        Dist = Math.Acos(Dist)
+        ' One point with itself can round the sum just above 1, where Acos gives NaN.
+        Dist = Math.Acos(Math.Min(Dist, 1.0))
         Dist = Rad2Deg(Dist)
         ' Degrees of arc times 60 gives minutes of arc. Config.MPHPerKnot then scales that to
         ' miles.

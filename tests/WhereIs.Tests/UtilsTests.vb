@@ -16,6 +16,8 @@ Public Class UtilsTests
         Assert.Equal(111.12, WhereIs.Utils.Distance(45, 9, 46, 9, "Km"), 2)
         Assert.Equal(69.05, WhereIs.Utils.Distance(45, 9, 46, 9, "Ml"), 2)
         Assert.Equal(60.0, WhereIs.Utils.Distance(45, 9, 46, 9, "Nm"), 2)
+        ' The cosine sum of one point with itself rounds above 1 here.
+        Assert.Equal(0.0, WhereIs.Utils.Distance(12, 1, 12, 1, "Km"))
     End Sub
 
     <Fact>
