@@ -106,9 +106,9 @@ Public Class MyCoords
                     SecondsPos = Math.Round((MiniutsPos - Int(MiniutsPos)) * 60, 3)
                     Result = GratesPos & "° " & Int(MiniutsPos) & "' " & SecondsPos & "" & Chr(34) & " " & GradeStr
                 Else
-                    Result = (Int(m_Latitude).ToString & Math.Round((m_Latitude - Int(m_Latitude)) * 60, 6).ToString)
-                    If Int(m_Latitude) < 10 Then Result = "0" & Result
-                    Result = Result & GradeStr & " " & Result
+                    Result = (Int(Math.Abs(m_Latitude)).ToString & Math.Round((Math.Abs(m_Latitude) - Int(Math.Abs(m_Latitude))) * 60, 6).ToString)
+                    If Int(Math.Abs(m_Latitude)) < 10 Then Result = "0" & Result
+                    Result = Result & GradeStr
                 End If
 
             Case "longitude"
@@ -120,14 +120,14 @@ Public Class MyCoords
                     SecondsPos = Math.Round((MiniutsPos - Int(MiniutsPos)) * 60, 3)
                     Result = GratesPos & "° " & Int(MiniutsPos) & "' " & SecondsPos & "" & Chr(34) & " " & GradeStr
                 Else
-                    Result = (Int(m_Longitude).ToString & Math.Round((m_Longitude - Int(m_Longitude)) * 60, 6).ToString)
-                    Select Case Int(m_Longitude)
+                    Result = (Int(Math.Abs(m_Longitude)).ToString & Math.Round((Math.Abs(m_Longitude) - Int(Math.Abs(m_Longitude))) * 60, 6).ToString)
+                    Select Case Int(Math.Abs(m_Longitude))
                         Case Is < 10
                             Result = "00" & Result
                         Case Is < 100
                             Result = "0" & Result
                     End Select
-                    Result = Result & GradeStr & " " & Result
+                    Result = Result & GradeStr
                 End If
 
         End Select

@@ -14,6 +14,13 @@ Public Class MyCoordsTests
     End Sub
 
     <Fact>
+    Public Sub UnformattedCoordsHaveDegreesMinutesAndTheLetterOnce()
+        Dim Position As New WhereIs.MyCoords("Test", Date.Now, True, -45.4642, -9.19, 0, 0)
+        Assert.Equal("4527.852S", Position.CoordsToStr("Latitude", False))
+        Assert.Equal("00911.4W", Position.CoordsToStr("Longitude", False))
+    End Sub
+
+    <Fact>
     Public Sub EmptyFieldsKeepThePreviousValues()
         Dim Position As New WhereIs.MyCoords("Test")
         Position.ParseGPRMC(Sentence)
