@@ -246,6 +246,7 @@ Public Class Start
               dash1.DashStyle = DashStyle.Dash
               .DrawEllipse(dash1, CInt(centerDirection.X - lng - 4 / DimScale), CInt(centerDirection.Y - lng - 4 / DimScale), _
                            CInt(lng * 2 + 8 / DimScale), CInt(lng * 2 + 8 / DimScale))
+              dash1.Dispose()
 
               'Draw distance
               strMeasure = Distance & " " & Unit
