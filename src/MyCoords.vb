@@ -106,8 +106,9 @@ Public Class MyCoords
                     SecondsPos = Math.Round((MiniutsPos - Int(MiniutsPos)) * 60, 3)
                     Result = GratesPos & "° " & Int(MiniutsPos) & "' " & SecondsPos & "" & Chr(34) & " " & GradeStr
                 Else
-                    Result = (Int(Math.Abs(m_Latitude)).ToString & Math.Round((Math.Abs(m_Latitude) - Int(Math.Abs(m_Latitude))) * 60, 6).ToString)
-                    If Int(Math.Abs(m_Latitude)) < 10 Then Result = "0" & Result
+                    GratesPos = Int(Math.Abs(m_Latitude))
+                    Result = (GratesPos.ToString & Math.Round((Math.Abs(m_Latitude) - GratesPos) * 60, 6).ToString)
+                    If GratesPos < 10 Then Result = "0" & Result
                     Result = Result & GradeStr
                 End If
 
@@ -120,8 +121,9 @@ Public Class MyCoords
                     SecondsPos = Math.Round((MiniutsPos - Int(MiniutsPos)) * 60, 3)
                     Result = GratesPos & "° " & Int(MiniutsPos) & "' " & SecondsPos & "" & Chr(34) & " " & GradeStr
                 Else
-                    Result = (Int(Math.Abs(m_Longitude)).ToString & Math.Round((Math.Abs(m_Longitude) - Int(Math.Abs(m_Longitude))) * 60, 6).ToString)
-                    Select Case Int(Math.Abs(m_Longitude))
+                    GratesPos = Int(Math.Abs(m_Longitude))
+                    Result = (GratesPos.ToString & Math.Round((Math.Abs(m_Longitude) - GratesPos) * 60, 6).ToString)
+                    Select Case GratesPos
                         Case Is < 10
                             Result = "00" & Result
                         Case Is < 100
