@@ -90,46 +90,46 @@ Public Class MyCoords
     Public Function CoordsToStr(ByVal Coord As String, ByVal Formatted As Boolean) As String
 
         Dim Result As String = String.Empty
-        Dim GradeStr As String
-        GradeStr = String.Empty
-        Dim GratesPos As Integer
-        Dim MiniutsPos, SecondsPos As Double
+        Dim HemisphereStr As String
+        HemisphereStr = String.Empty
+        Dim DegreesPos As Integer
+        Dim MinutesPos, SecondsPos As Double
 
         Select Case Coord.ToLower
 
             Case "latitude"
                 'LATITUDINE
-                If m_Latitude >= 0 Then GradeStr = "N" Else GradeStr = "S"
+                If m_Latitude >= 0 Then HemisphereStr = "N" Else HemisphereStr = "S"
                 If Formatted Then
-                    GratesPos = Int(Math.Abs(m_Latitude))
-                    MiniutsPos = Math.Round((Math.Abs(m_Latitude) - GratesPos) * 60, 6)
-                    SecondsPos = Math.Round((MiniutsPos - Int(MiniutsPos)) * 60, 3)
-                    Result = GratesPos & "° " & Int(MiniutsPos) & "' " & SecondsPos & "" & Chr(34) & " " & GradeStr
+                    DegreesPos = Int(Math.Abs(m_Latitude))
+                    MinutesPos = Math.Round((Math.Abs(m_Latitude) - DegreesPos) * 60, 6)
+                    SecondsPos = Math.Round((MinutesPos - Int(MinutesPos)) * 60, 3)
+                    Result = DegreesPos & "° " & Int(MinutesPos) & "' " & SecondsPos & "" & Chr(34) & " " & HemisphereStr
                 Else
-                    GratesPos = Int(Math.Abs(m_Latitude))
-                    Result = (GratesPos.ToString & Math.Round((Math.Abs(m_Latitude) - GratesPos) * 60, 6).ToString)
-                    If GratesPos < 10 Then Result = "0" & Result
-                    Result = Result & GradeStr
+                    DegreesPos = Int(Math.Abs(m_Latitude))
+                    Result = (DegreesPos.ToString & Math.Round((Math.Abs(m_Latitude) - DegreesPos) * 60, 6).ToString)
+                    If DegreesPos < 10 Then Result = "0" & Result
+                    Result = Result & HemisphereStr
                 End If
 
             Case "longitude"
                 'LONGITUDINE
-                If m_Longitude >= 0 Then GradeStr = "E" Else GradeStr = "W"
+                If m_Longitude >= 0 Then HemisphereStr = "E" Else HemisphereStr = "W"
                 If Formatted Then
-                    GratesPos = Int(Math.Abs(m_Longitude))
-                    MiniutsPos = Math.Round((Math.Abs(m_Longitude) - GratesPos) * 60, 6)
-                    SecondsPos = Math.Round((MiniutsPos - Int(MiniutsPos)) * 60, 3)
-                    Result = GratesPos & "° " & Int(MiniutsPos) & "' " & SecondsPos & "" & Chr(34) & " " & GradeStr
+                    DegreesPos = Int(Math.Abs(m_Longitude))
+                    MinutesPos = Math.Round((Math.Abs(m_Longitude) - DegreesPos) * 60, 6)
+                    SecondsPos = Math.Round((MinutesPos - Int(MinutesPos)) * 60, 3)
+                    Result = DegreesPos & "° " & Int(MinutesPos) & "' " & SecondsPos & "" & Chr(34) & " " & HemisphereStr
                 Else
-                    GratesPos = Int(Math.Abs(m_Longitude))
-                    Result = (GratesPos.ToString & Math.Round((Math.Abs(m_Longitude) - GratesPos) * 60, 6).ToString)
-                    Select Case GratesPos
+                    DegreesPos = Int(Math.Abs(m_Longitude))
+                    Result = (DegreesPos.ToString & Math.Round((Math.Abs(m_Longitude) - DegreesPos) * 60, 6).ToString)
+                    Select Case DegreesPos
                         Case Is < 10
                             Result = "00" & Result
                         Case Is < 100
                             Result = "0" & Result
                     End Select
-                    Result = Result & GradeStr
+                    Result = Result & HemisphereStr
                 End If
 
         End Select
