@@ -104,7 +104,7 @@ Public Class MyCoords
                     DegreesPos = Int(Math.Abs(m_Latitude))
                     MinutesPos = Math.Round((Math.Abs(m_Latitude) - DegreesPos) * 60, 6)
                     SecondsPos = Math.Round((MinutesPos - Int(MinutesPos)) * 60, 3)
-                    Result = DegreesPos & "° " & Int(MinutesPos) & "' " & SecondsPos & "" & Chr(34) & " " & HemisphereStr
+                    Result = DegreesPos & "° " & Int(MinutesPos) & "' " & SecondsPos & ControlChars.Quote & " " & HemisphereStr
                 Else
                     DegreesPos = Int(Math.Abs(m_Latitude))
                     Result = (DegreesPos.ToString & Math.Round((Math.Abs(m_Latitude) - DegreesPos) * 60, 6).ToString)
@@ -119,7 +119,7 @@ Public Class MyCoords
                     DegreesPos = Int(Math.Abs(m_Longitude))
                     MinutesPos = Math.Round((Math.Abs(m_Longitude) - DegreesPos) * 60, 6)
                     SecondsPos = Math.Round((MinutesPos - Int(MinutesPos)) * 60, 3)
-                    Result = DegreesPos & "° " & Int(MinutesPos) & "' " & SecondsPos & "" & Chr(34) & " " & HemisphereStr
+                    Result = DegreesPos & "° " & Int(MinutesPos) & "' " & SecondsPos & ControlChars.Quote & " " & HemisphereStr
                 Else
                     DegreesPos = Int(Math.Abs(m_Longitude))
                     Result = (DegreesPos.ToString & Math.Round((Math.Abs(m_Longitude) - DegreesPos) * 60, 6).ToString)
