@@ -166,7 +166,7 @@ Public Class MyCoords
         Dim Params As String() = Data.Split(",")
 
         ' An empty field keeps the previous value. "A" sets a fix, and any other letter clears it.
-        If Params(2) <> String.Empty Then m_SatelliteFix = IIf(Params(2).ToLower = "a", True, False)
+        If Params(2) <> String.Empty Then m_SatelliteFix = (Params(2).ToLower = "a")
         ' The position changes only when all four fields are present, and only then is True
         ' returned. Speed and bearing are still read when this check fails.
         If (Params(3) <> String.Empty And Params(4) <> String.Empty And Params(5) <> String.Empty And Params(6) <> String.Empty) Then
