@@ -229,23 +229,23 @@ Public Class Start
               End If
 
               'Draw Direction
-              Dim lng As Integer = (CompassDestRect.Top - 20 / DimScale - pntFirstLine.Y) / 2
-              Dim centerDirection As Point = New Point((bmpDirection.Width / 2), pntFirstLine.Y + CInt(lng))
+              Dim radiusDirection As Integer = (CompassDestRect.Top - 20 / DimScale - pntFirstLine.Y) / 2
+              Dim centerDirection As Point = New Point((bmpDirection.Width / 2), pntFirstLine.Y + CInt(radiusDirection))
               If GPSConnected Then
-                DrawDirection(gDirection, centerDirection, CInt(lng), Direction - 90, brsRed, brsOrange)
+                DrawDirection(gDirection, centerDirection, CInt(radiusDirection), Direction - 90, brsRed, brsOrange)
               Else
-                DrawDirection(gDirection, centerDirection, CInt(lng), Direction - 90, brsDarkGray, brsGray)
+                DrawDirection(gDirection, centerDirection, CInt(radiusDirection), Direction - 90, brsDarkGray, brsGray)
               End If
 
               Dim dash1 As New Pen(Color.Black)
               dash1.Width = 2 / DimScale
               dash1.DashStyle = DashStyle.Solid
-              .DrawEllipse(dash1, CInt(centerDirection.X - lng - 5 / DimScale), CInt(centerDirection.Y - lng - 5 / DimScale), _
-                           CInt(lng * 2 + 10 / DimScale), CInt(lng * 2 + 10 / DimScale))
+              .DrawEllipse(dash1, CInt(centerDirection.X - radiusDirection - 5 / DimScale), CInt(centerDirection.Y - radiusDirection - 5 / DimScale), _
+                           CInt(radiusDirection * 2 + 10 / DimScale), CInt(radiusDirection * 2 + 10 / DimScale))
               dash1.Width = 1 / DimScale
               dash1.DashStyle = DashStyle.Dash
-              .DrawEllipse(dash1, CInt(centerDirection.X - lng - 4 / DimScale), CInt(centerDirection.Y - lng - 4 / DimScale), _
-                           CInt(lng * 2 + 8 / DimScale), CInt(lng * 2 + 8 / DimScale))
+              .DrawEllipse(dash1, CInt(centerDirection.X - radiusDirection - 4 / DimScale), CInt(centerDirection.Y - radiusDirection - 4 / DimScale), _
+                           CInt(radiusDirection * 2 + 8 / DimScale), CInt(radiusDirection * 2 + 8 / DimScale))
               dash1.Dispose()
 
               'Draw distance
