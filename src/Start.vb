@@ -230,11 +230,11 @@ Public Class Start
 
               'Draw Direction
               Dim radiusDirection As Integer = (CompassDestRect.Top - 20 / DimScale - pntFirstLine.Y) / 2
-              Dim centerDirection As Point = New Point((bmpDirection.Width / 2), pntFirstLine.Y + CInt(radiusDirection))
+              Dim centerDirection As Point = New Point(bmpDirection.Width / 2, pntFirstLine.Y + radiusDirection)
               If GPSConnected Then
-                DrawDirection(gDirection, centerDirection, CInt(radiusDirection), Direction - 90, brsRed, brsOrange)
+                DrawDirection(gDirection, centerDirection, radiusDirection, Direction - 90, brsRed, brsOrange)
               Else
-                DrawDirection(gDirection, centerDirection, CInt(radiusDirection), Direction - 90, brsDarkGray, brsGray)
+                DrawDirection(gDirection, centerDirection, radiusDirection, Direction - 90, brsDarkGray, brsGray)
               End If
 
               Dim dash1 As New Pen(Color.Black)
