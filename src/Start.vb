@@ -237,16 +237,16 @@ Public Class Start
                 DrawDirection(gDirection, centerDirection, radiusDirection, Direction - 90, brsDarkGray, brsGray)
               End If
 
-              Dim dash1 As New Pen(Color.Black)
-              dash1.Width = 2 / DimScale
-              dash1.DashStyle = DashStyle.Solid
-              .DrawEllipse(dash1, CInt(centerDirection.X - radiusDirection - 5 / DimScale), CInt(centerDirection.Y - radiusDirection - 5 / DimScale), _
+              Dim penRing As New Pen(Color.Black)
+              penRing.Width = 2 / DimScale
+              penRing.DashStyle = DashStyle.Solid
+              .DrawEllipse(penRing, CInt(centerDirection.X - radiusDirection - 5 / DimScale), CInt(centerDirection.Y - radiusDirection - 5 / DimScale), _
                            CInt(radiusDirection * 2 + 10 / DimScale), CInt(radiusDirection * 2 + 10 / DimScale))
-              dash1.Width = 1 / DimScale
-              dash1.DashStyle = DashStyle.Dash
-              .DrawEllipse(dash1, CInt(centerDirection.X - radiusDirection - 4 / DimScale), CInt(centerDirection.Y - radiusDirection - 4 / DimScale), _
+              penRing.Width = 1 / DimScale
+              penRing.DashStyle = DashStyle.Dash
+              .DrawEllipse(penRing, CInt(centerDirection.X - radiusDirection - 4 / DimScale), CInt(centerDirection.Y - radiusDirection - 4 / DimScale), _
                            CInt(radiusDirection * 2 + 8 / DimScale), CInt(radiusDirection * 2 + 8 / DimScale))
-              dash1.Dispose()
+              penRing.Dispose()
 
               'Draw distance
               strMeasure = Distance & " " & Unit
