@@ -139,8 +139,7 @@ Module Utils
         ' centre (100,100), radius 10 and 90 degrees give (100,110), straight down.
         Dim x As Integer = CInt(Math.Cos(Deg2Rad(grado)) * raggio)
         Dim y As Integer = CInt(Math.Sin(Deg2Rad(grado)) * raggio)
-        Dim p As New Point(Centro.X + x, Centro.Y + y)
-        Return p
+        Return New Point(Centro.X + x, Centro.Y + y)
     End Function
 
     Public Function ConvertSpeed(ByVal Speed As Double, ByVal SpeedUnit As String) As Integer
