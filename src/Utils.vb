@@ -180,7 +180,7 @@ Module Utils
             Using sr As New StreamReader(Config.DirProgram & "\Settings.dat")
                 Dim line As String = sr.ReadLine
                 Do Until line Is Nothing
-                    ' Only the text before the first second "=" is kept, so a value containing "="
+                    ' Only the text up to a second "=" is kept, so a value containing "="
                     ' is cut short. Unknown keys are skipped. A known key with no "=" throws when
                     ' index 1 is read.
                     TmpValues = line.Split("="c)
