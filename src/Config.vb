@@ -45,10 +45,10 @@ Module Config
     Public TimeRefresh As Integer = 100
 
     '---KNOT <-> MPH RATIO---
-    Public MPHPerKnot As Double = Double.Parse("1.150779", NmeaCultureInfo)
+    Public MPHPerKnot As Double = 1.150779
 
     '---KNOT <-> KMH RATIO---
-    Public KMHPerKnot As Double = Double.Parse("1.852", NmeaCultureInfo)
+    Public KMHPerKnot As Double = 1.852
 
     '---ALL BRUSH TO DRAWING---
     Public brsBlack As New SolidBrush(Color.Black)
