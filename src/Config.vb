@@ -51,11 +51,11 @@ Module Config
     Public KMHPerKnot As Double = 1.852
 
     '---ALL BRUSH TO DRAWING---
-    Public brsBlack As New SolidBrush(Color.Black)
     ''' <summary>
     ''' These brushes are built once and shared by every form, so a form that disposes one breaks
     ''' later drawing everywhere else.
     ''' </summary>
+    Public brsBlack As New SolidBrush(Color.Black)
     Public brsWhite As New SolidBrush(Color.White)
     Public brsBlue As New SolidBrush(Color.Blue)
     Public brsRed As New SolidBrush(Color.Red)
@@ -65,10 +65,10 @@ Module Config
     Public penBlack As New Pen(Color.Black, 1)
 
     '---ALL FONT TO DRAWING---
-    Public fntLittle As New Font("Arial", 14, FontStyle.Regular)
     ''' <summary>
     ''' Fonts are shared the same way as the brushes and must stay undisposed while any form draws.
     ''' </summary>
+    Public fntLittle As New Font("Arial", 14, FontStyle.Regular)
     Public fntBig As New Font("Arial", 20, FontStyle.Regular)
     Public fntLittleBold As New Font("Arial", 14, FontStyle.Bold)
     Public fntBigBold As New Font("Arial", 20, FontStyle.Bold)
