@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-' Job 9 About: the version, and the donation page and website handed to the desktop's browser.
+' About: the version, and the donation page and website handed to the desktop's browser.
 Public Class AboutTests
 
     <Fact>

@@ -1,4 +1,4 @@
-' Job 3 and 6 (Recents.dat), job 8 (Settings.dat): the files beside the program.
+' Recents.dat and Settings.dat: the files beside the program.
 Public Class FilesTests
     Implements IDisposable
 

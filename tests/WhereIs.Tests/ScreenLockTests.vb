@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 Imports System.Reflection
 
-' Job 11 Screen lock and taskbar: the main form's Activated and Deactivate handlers.
+' Screen lock and taskbar: the main form's Activated and Deactivate handlers.
 Public Class ScreenLockTests
 
     Private Const Power As String = "HKEY_LOCAL_MACHINE\System\CurrentControlSet\Control\Power\Timeouts"

@@ -1,6 +1,6 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' Job 1 Start, job 2 Live position: the main form as the program opens it, reading a port.
+' Start and live position: the main form as the program opens it, reading a port.
 Public Class StartTests
     Implements IDisposable
 

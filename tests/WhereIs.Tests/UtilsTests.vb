@@ -1,4 +1,4 @@
-' Job 4 Navigate: direction and distance to the destination, as OnPaint asks Utils for them.
+' Navigate: direction and distance to the destination, as OnPaint asks Utils for them.
 Public Class UtilsTests
 
     <Fact>
